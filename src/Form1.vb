@@ -847,6 +847,9 @@ Public Class Form1
                         Start = Format(TimeResult, "HH:mm").ToString
 
                         Finish = docs(8).ToString
+                        If Finish = "" Then
+                            GoTo NEXTROW
+                        End If
                         ' CDate cannot parse an hour of 24, so an end-of-day midnight is replaced
                         ' with the last half hour before it.
                         If Finish = "24:00" Or Finish = "24:00:00" Then
@@ -882,9 +885,6 @@ Public Class Form1
                         End If
 
                         Finish = Format(TimeResult2, "HH:mm").ToString
-                        If Finish = "" Then
-                            GoTo NEXTROW
-                        End If
 
                         Week = docs(9).ToString
                         If Week = "" Then
