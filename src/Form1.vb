@@ -49,10 +49,10 @@ Public Class Form1
             Exit Sub
         End If
 
-        ' P1 ends as the position of the last backslash (Chr(92)). For "C:\Data\Depts.txt", P1 is
-        ' 8 and FileName is "C:\Data".
+        ' P1 ends as the position of the last directory separator ("\" on Windows, "/" on Unix). For
+        ' "C:\Data\Depts.txt", P1 is 8 and FileName is "C:\Data".
         For Ctr = 1 To strName_Length
-            If Mid$(strName, Ctr, 1) = Chr(92) Then
+            If Mid$(strName, Ctr, 1) = System.IO.Path.DirectorySeparatorChar Then
                 P1 = Ctr
             End If
         Next
@@ -98,7 +98,7 @@ Public Class Form1
         End If
 
         For Ctr = 1 To strName_Length
-            If Mid$(strName, Ctr, 1) = Chr(92) Then
+            If Mid$(strName, Ctr, 1) = Path.DirectorySeparatorChar Then
                 P1 = Ctr
             End If
         Next
@@ -145,7 +145,7 @@ Public Class Form1
         End If
 
         For Ctr = 1 To strName_Length
-            If Mid$(strName, Ctr, 1) = Chr(92) Then
+            If Mid$(strName, Ctr, 1) = Path.DirectorySeparatorChar Then
                 P1 = Ctr
             End If
         Next
