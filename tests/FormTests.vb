@@ -73,6 +73,54 @@ Public Class FormTests
         End Using
     End Sub
 
+    ''' <summary>Clicks a file picker and answers its dialog with file, or cancels it when file is Nothing.</summary>
+    Private Shared Function Pick(f As Form1, picker As Button, file As String) As String()
+        Answer(Sub(d)
+                   If file Is Nothing Then
+                       Press(d, "Cancel")
+                       Return
+                   End If
+                   d.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.Text = "").Text = file
+                   Press(d, "Open")
+               End Sub)
+        picker.PerformClick()
+        Return {f.TextBox1.Text, f.TextBox2.Text, f.TextBox3.Text, f.TextBox4.Text}
+    End Function
+
+    <Fact>
+    Public Sub DepartmentsPickerFillsItsBoxAndResetsTheOthers()
+        Using f As New Form1
+            f.Show()
+            f.TextBox2.Text = "rooms"
+            f.TextBox3.Text = "events"
+            Assert.Equal({"", "rooms", "events", ""}, Pick(f, f.Button1, Nothing))
+            Dim file As String = Write("depts.txt")
+            Assert.Equal({file, "Please Select A CELCAT Rooms File....", "Please Select A CELCAT Events File....", Dir}, Pick(f, f.Button1, file))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RoomsPickerFillsItsBoxAndResetsEvents()
+        Using f As New Form1
+            f.Show()
+            f.TextBox1.Text = "depts"
+            f.TextBox3.Text = "events"
+            Dim file As String = Write("rooms.txt")
+            Assert.Equal({"depts", file, "Please Select A CELCAT Events File....", Dir}, Pick(f, f.Button2, file))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EventsPickerFillsItsBox()
+        Using f As New Form1
+            f.Show()
+            f.TextBox1.Text = "depts"
+            f.TextBox2.Text = "rooms"
+            Dim file As String = Write("events.txt")
+            Assert.Equal({"depts", "rooms", file, Dir}, Pick(f, f.Button3, file))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub OutputFolderPickerTakesTheChosenFolder()
         Using f As New Form1
