@@ -779,13 +779,12 @@ Public Class Form1
                         EventID = "ID_" & i3 & "_" & docs(1).ToString
                         EventType = docs(2).ToString
                         EventOwner = docs(3).ToString
-                        EventSize = docs(4).ToString
-
-                        DoubleBookingFlag = IsNothing(EventSize)
+                        ' A blank or non-numeric size is stored as 1.
+                        DoubleBookingFlag = Not IsNumeric(docs(4).ToString)
                         If DoubleBookingFlag = True Then
                             EventSize = 1
                         Else
-
+                            EventSize = docs(4).ToString
                         End If
 
                         ' A zero size is stored as 1.

@@ -53,7 +53,8 @@ Public Class FormTests
             "E2|101|Lec|OPT|50|R1|Mon|09:20|10:05|1",
             "E3|102|Tut|ANC|0|R3|Tue|22:45|24:00|2",
             "E4|103|Tut|ANC|5||Wed|10:00|11:00|3",
-            "E5|104|Tut|ANC|5|R3|Wed|10:00||3")
+            "E5|104|Tut|ANC|5|R3|Wed|10:00||3",
+            "E6|105|Lec|OPT||R1|Thu|09:00|10:00|4")
         f.TextBox4.Text = Directory.CreateDirectory(Path.Combine(Dir, "out")).FullName
         Return f
     End Function
@@ -159,9 +160,10 @@ Public Class FormTests
                       "T Targets|Lab" & targets,
                       "T Targets|Lecture" & targets},
                      Output("Targets"))
-        ' E1 shares E2's rounded slot and is smaller; E4 has no room and E5 no finish.
+        ' E1 shares E2's rounded slot and is smaller; E4 has no room, E5 no finish and E6 no size.
         Assert.Equal({"EventKey|EventID|EventType|EventOwner|EventSize|RoomKey|Day|Start|Finish|Week",
                       "KEY_T_3_E2|ID_3_101|Lec|OPT|50|R1|Mon|09:00|10:30|1",
+                      "KEY_T_7_E6|ID_7_105|Lec|OPT|1|R1|Thu|09:00|10:00|4",
                       "KEY_T_4_E3|ID_4_102|Tut|ANC|1|R3|Tue|22:30|23:30|2"},
                      Output("Events"))
     End Sub
