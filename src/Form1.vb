@@ -794,9 +794,9 @@ Public Class Form1
 
                         RoomKey2 = docs(5).ToString
                         If RoomKey2 = "" Then
-                            ' A row missing a room, day, start, finish or week is dropped by
-                            ' jumping past the row add. The label sits inside the Try, so the loop
-                            ' carries on.
+                            ' A row missing a room, day, start, finish or week, or whose start or
+                            ' finish is not a time, is dropped by jumping past the row add. The label
+                            ' sits inside the Try, so the loop carries on.
                             GoTo NEXTROW
                         End If
 
@@ -806,7 +806,7 @@ Public Class Form1
                         End If
 
                         Start = docs(7).ToString
-                        If Start = "" Then
+                        If Not IsDate(Start) Then
                             GoTo NEXTROW
                         End If
 
@@ -846,13 +846,13 @@ Public Class Form1
                         Start = Format(TimeResult, "HH:mm").ToString
 
                         Finish = docs(8).ToString
-                        If Finish = "" Then
-                            GoTo NEXTROW
-                        End If
                         ' CDate cannot parse an hour of 24, so an end-of-day midnight is replaced
                         ' with the last half hour before it.
                         If Finish = "24:00" Or Finish = "24:00:00" Then
                             Finish = "23:30"
+                        End If
+                        If Not IsDate(Finish) Then
+                            GoTo NEXTROW
                         End If
 
                         Dim TimeResult2 As DateTime
