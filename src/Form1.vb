@@ -1147,11 +1147,11 @@ NextRow:
             ExportWriter.Close()
         End If
 
+        Label6.Text = "RUIS Files Successfully Written!"
 
 ' Reached after the last file is written and also from every GoTo on invalid input, so the cursor
-' is always restored.
+' is always restored. Only the first path reports success.
 EndProc1:
-        Label6.Text = "RUIS Files Successfully Written!"
         Me.Refresh()
         Me.Cursor = System.Windows.Forms.Cursors.Default
         System.Windows.Forms.Application.DoEvents()
