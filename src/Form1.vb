@@ -264,7 +264,8 @@ Public Class Form1
             If Mid$(DATASETNAME, k, 1) = "/" Or Mid$(DATASETNAME, k, 1) = "\" Or _
                   Mid$(DATASETNAME, k, 1) = ":" Or Mid$(DATASETNAME, k, 1) = "*" Or _
                   Mid$(DATASETNAME, k, 1) = "?" Or Mid$(DATASETNAME, k, 1) = "<" Or _
-                  Mid$(DATASETNAME, k, 1) = ">" Or Mid$(DATASETNAME, k, 1) = "|" Then
+                  Mid$(DATASETNAME, k, 1) = ">" Or Mid$(DATASETNAME, k, 1) = "|" Or _
+                  Mid$(DATASETNAME, k, 1) = Chr(34) Then
                 MsgBox("The character " & Mid$(DATASETNAME, k, 1) & _
                       " is not allowed." & vbLf & vbLf & _
                       "Please enter another Dataset name.", MsgBoxStyle.Critical, "CMIS RUIS Interface")
