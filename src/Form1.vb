@@ -26,7 +26,6 @@ Public Class Form1
         Dim strName As String
         Dim strName_Length As Integer
         Dim FileName As String
-        Dim strList() As String
         Dim Ctr As Integer
 
         Path = New System.IO.FileInfo(Application.ExecutablePath).DirectoryName
@@ -188,48 +187,26 @@ Public Class Form1
     ''' </summary>
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
 
-        Dim P1 As Integer
         Dim strName As String
-        Dim strName_Length As Integer
         Dim FileName As String
-        Dim strList() As String
-        Dim Ctr As Integer
         Dim i As Long
         Dim i2 As Long
         Dim i3 As Long
         Dim dt As DataTable
         Dim hdr As String
-        Dim row As DataRow
         Dim col As DataColumn
         Dim dv As DataView
-        Dim cmhDT As DataTable
-        Dim cmhDV As DataView
         Dim DeptKey As String
         Dim DeptName As String
         Dim BenchmarkType As String
-        Dim EventFrequency As String
-        Dim entry, fileentry, folderentry As String
-        Dim filelist As ArrayList
+        Dim entry, fileentry As String
         Dim filename2 As String
         Dim filename3 As String
         Dim DATASETNAME As String
-        Dim BuildingList() As String
         Dim Index As Integer
         Dim k As Integer
-        Dim rtypes As Object
         Dim RoomType As String
-        Dim RowCt As Integer
-        Dim k2 As Long
-        Dim r As Long
-        Dim CSVHDR As String
-        Dim RoomTypes As Object
         Dim RowAdv As Integer
-        Dim FullOutput As Boolean
-        Dim VarBuilding As String
-        Dim BuildingSplit() As String
-        Dim RoomCount As Integer
-        Dim FilteredRow As DataRow
-        Dim EventSplit() As String
         Dim CSVHDR2 As String
         Dim UnknownFlag As Long
         Dim X As Integer
@@ -237,14 +214,9 @@ Public Class Form1
         Dim BookingB As String
 
 
-        Dim RandGen As Random
         Dim CSVHDR3 As String
         Dim RFFMax As Integer
         Dim RFFMin As Integer
-        Dim GenRFF As Integer
-        Dim RLMax As Integer
-        Dim RLMin As Integer
-        Dim GenRL As Integer = 30
 
         Label6.Text = "Loading Files......."
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
@@ -429,24 +401,13 @@ Public Class Form1
         'Define the table structure
         Dim dtRooms As DataTable
         Dim Appliedhdr As String
-        Dim RoomsRows As DataColumn
 
-        Dim BuildingListArray() As String
         Dim BuildingListTotal As Object
-        Dim BuildingLook As Object
-        Dim BuildingListCtr As Integer
         Dim TotalBuildingCt As Integer
 
-        Dim RowCount As Integer
-        Dim CTR2 As Integer
         Dim BuildingFound As Integer
 
-        Dim BuildingEntry As String
-        Dim BuildingEntry2 As String
         Dim newrows As DataRow
-        Dim Faculty As String
-        Dim School As String
-        Dim DeptCode As String
 
         dtRooms = New DataTable("ROOMS")
         UnknownFlag = 0
@@ -559,8 +520,6 @@ Public Class Form1
                     Dim Campus As String
                     Dim Precinct As String
                     Dim Building As String
-                    Dim RoomCodeList As String
-                    Dim RoomCode As String
 
                     Campus = docs(3).ToString
 
@@ -817,7 +776,6 @@ Public Class Form1
                         Dim TimeString As String
                         Dim IsThirty As Integer
                         Dim LeftOver As Integer
-                        Dim LeftOver2 As Integer
                         Dim CorrectMinutes As Integer
 
                         ' Formatting to HH:mm drops seconds before rounding. The string is
@@ -860,7 +818,6 @@ Public Class Form1
                         Dim TimeString2 As String
                         Dim IsThirty2 As Integer
                         Dim LeftOver1 As Integer
-                        Dim CorrectMinutes2 As Integer
 
                         TimeResult2 = Format(CDate(Finish), "HH:mm")
                         TimeString2 = FormatDateTime(TimeResult2, DateFormat.ShortTime)
@@ -934,7 +891,6 @@ NextRow:
         ' Equal slot keys end up next to each other with the largest event first, so the
         ' comparison below keeps the biggest event in each slot and flags the rest.
         dv.Sort = "DoubleBooking ASC, EventSize DESC"
-        Dim DoubleBookingSum As Integer
 
         RowAdv = 0
         Dim NewArr As Object
@@ -967,7 +923,6 @@ NextRow:
 
         Next
 
-        DoubleBookingSum = 0
         ' Compares each row with the next one. A match marks the later row "0" and leaves the
         ' first of the group at "1". For three events sharing a key with sizes 40, 25 and 10, only
         ' the 40 is exported.
@@ -977,7 +932,6 @@ NextRow:
 
             If BookingB = BookingA Then
                 NewArr(11, X + 1) = "0"
-                DoubleBookingSum = DoubleBookingSum + 1
                 'Mark Duplicate as zero
             Else
                 'Continue - not duplicated
@@ -994,13 +948,11 @@ NextRow:
         Dim EntryFlag As String
         Dim ExportFile As FileStream
         Dim ExportWriter As StreamWriter
-        Dim BuildingTotal As Long
         Dim FullPath As String
         Dim CSVHDR6 As String
 
 
         CSVHDR6 = ""
-        BuildingTotal = 1
 
         ' Output files are named "<dataset> RUIS ....txt" in the output folder. FileMode.Create
         ' overwrites an existing file, and FileShare.None makes the open fail if another program
@@ -1038,8 +990,6 @@ NextRow:
             ExportWriter.Flush()
             ExportWriter.Close()
         End If
-
-        BuildingTotal = 1
 
         FullPath = FileName & "\" & DATASETNAME & " RUIS Rooms.txt"
 
@@ -1085,8 +1035,6 @@ NextRow:
 
         'Now The Targets List Output
 
-        BuildingTotal = 1
-
         FullPath = FileName & "\" & DATASETNAME & " RUIS Targets.txt"
 
         ExportFile = New FileStream(FullPath, FileMode.Create, FileAccess.Write, FileShare.None)
@@ -1119,7 +1067,6 @@ NextRow:
         End If
 
         EntryFlag = "1"
-        BuildingTotal = 1
 
         FullPath = FileName & "\" & DATASETNAME & " RUIS Events.txt"
 
