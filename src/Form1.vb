@@ -25,7 +25,7 @@ Public Class Form1
         Dim Path As String
         Dim strName As String
         Dim strName_Length As Integer
-        Dim FileName As String
+        Dim FolderName As String
         Dim Ctr As Integer
 
         Path = New System.IO.FileInfo(Application.ExecutablePath).DirectoryName
@@ -49,21 +49,21 @@ Public Class Form1
         End If
 
         ' P1 ends as the position of the last directory separator ("\" on Windows, "/" on Unix). For
-        ' "C:\Data\Depts.txt", P1 is 8 and FileName is "C:\Data".
+        ' "C:\Data\Depts.txt", P1 is 8 and FolderName is "C:\Data".
         For Ctr = 1 To strName_Length
             If Mid$(strName, Ctr, 1) = System.IO.Path.DirectorySeparatorChar Then
                 P1 = Ctr
             End If
         Next
 
-        FileName = Mid$(strName, 1, P1 - 1)
+        FolderName = Mid$(strName, 1, P1 - 1)
         TextBox1.Text = strName
         TextBox2.Text = "Please Select A CELCAT Rooms File...."
         TextBox3.Text = "Please Select A CELCAT Events File...."
-        TextBox4.Text = FileName
+        TextBox4.Text = FolderName
 
         'Default path
-        OpenFileDialog1.InitialDirectory = FileName
+        OpenFileDialog1.InitialDirectory = FolderName
 
         Me.Refresh()
     End Sub
@@ -77,7 +77,7 @@ Public Class Form1
         Dim OpenFileDialog1 As New OpenFileDialog
         Dim strName As String
         Dim strName_Length As Integer
-        Dim FileName As String
+        Dim FolderName As String
         Dim Ctr As Integer
 
         'Title
@@ -102,14 +102,14 @@ Public Class Form1
             End If
         Next
 
-        FileName = Mid$(strName, 1, P1 - 1)
+        FolderName = Mid$(strName, 1, P1 - 1)
         TextBox2.Text = strName
         TextBox3.Text = "Please Select A CELCAT Events File...."
         ' Picking an input file after choosing the output folder replaces the output folder with
         ' that file's directory.
-        TextBox4.Text = FileName
+        TextBox4.Text = FolderName
 
-        OpenFileDialog1.InitialDirectory = FileName
+        OpenFileDialog1.InitialDirectory = FolderName
         Me.Refresh()
 
 
@@ -124,7 +124,7 @@ Public Class Form1
         Dim OpenFileDialog1 As New OpenFileDialog
         Dim strName As String
         Dim strName_Length As Integer
-        Dim FileName As String
+        Dim FolderName As String
         Dim Ctr As Integer
 
         'Title
@@ -149,10 +149,10 @@ Public Class Form1
             End If
         Next
 
-        FileName = Mid$(strName, 1, P1 - 1)
+        FolderName = Mid$(strName, 1, P1 - 1)
         TextBox3.Text = strName
-        TextBox4.Text = FileName
-        OpenFileDialog1.InitialDirectory = FileName
+        TextBox4.Text = FolderName
+        OpenFileDialog1.InitialDirectory = FolderName
         Me.Refresh()
 
     End Sub
@@ -188,7 +188,7 @@ Public Class Form1
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
 
         Dim strName As String
-        Dim FileName As String
+        Dim FolderName As String
         Dim i As Long
         Dim i2 As Long
         Dim i3 As Long
@@ -215,8 +215,8 @@ Public Class Form1
 
 
         Dim CSVHDR3 As String
-        Dim RFFMax As Integer
-        Dim RFFMin As Integer
+        Dim RoomArea As Integer
+        Dim Capacity As Integer
 
         Label6.Text = "Loading Files......."
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
@@ -275,8 +275,8 @@ Public Class Form1
             GoTo EndProc1
         End If
 
-        FileName = TextBox4.Text
-        If FileName = "" Then
+        FolderName = TextBox4.Text
+        If FolderName = "" Then
             MsgBox("Please select an output folder", MsgBoxStyle.Critical, "CELCAT RUIS Interface")
             GoTo EndProc1
         End If
@@ -402,10 +402,10 @@ Public Class Form1
         Dim dtRooms As DataTable
         Dim Appliedhdr As String
 
-        Dim BuildingListTotal As Object
-        Dim TotalBuildingCt As Integer
+        Dim RoomTypeList As Object
+        Dim RoomTypeCount As Integer
 
-        Dim BuildingFound As Integer
+        Dim RoomTypeFound As Integer
 
         Dim newrows As DataRow
 
@@ -413,11 +413,11 @@ Public Class Form1
         UnknownFlag = 0
         Appliedhdr = ""
 
-        TotalBuildingCt = 0
-        BuildingFound = 0
+        RoomTypeCount = 0
+        RoomTypeFound = 0
         ' Index 0 is a placeholder, so the list always has at least one entry to search.
-        BuildingListTotal = New Object(TotalBuildingCt) {}
-        BuildingListTotal(TotalBuildingCt) = "Room Type List"
+        RoomTypeList = New Object(RoomTypeCount) {}
+        RoomTypeList(RoomTypeCount) = "Room Type List"
 
         'Column 1 Key
         col = dtRooms.Columns.Add("RowID", Type.GetType("System.Int32"))
@@ -551,25 +551,25 @@ Public Class Form1
                     Try
                         ' Column 9 becomes Capacity. A missing or non-numeric value throws and
                         ' falls back to 1, and zero is also raised to 1.
-                        RFFMin = docs(8).ToString
+                        Capacity = docs(8).ToString
                     Catch
-                        RFFMin = 1
+                        Capacity = 1
                     End Try
 
-                    If RFFMin = 0 Then
-                        RFFMin = 1
+                    If Capacity = 0 Then
+                        Capacity = 1
                     End If
 
                     Try
                         ' Column 10 becomes RoomArea. If it is missing, non-numeric or 1, it is
                         ' set to twice the capacity, so a capacity of 25 gives 50.
-                        RFFMax = docs(9).ToString
+                        RoomArea = docs(9).ToString
                     Catch
-                        RFFMax = (RFFMin * 2)
+                        RoomArea = (Capacity * 2)
                     End Try
 
-                    If RFFMax = 1 Then
-                        RFFMax = (RFFMin * 2)
+                    If RoomArea = 1 Then
+                        RoomArea = (Capacity * 2)
                     End If
 
                     'FOR NOW ALL Rooms set to BOOKABLE = TRUE
@@ -588,8 +588,8 @@ Public Class Form1
                     newrows("Building") = Building
                     newrows("RoomType") = RoomType
                     newrows("BenchmarkType") = BenchmarkType
-                    newrows("Capacity") = RFFMin
-                    newrows("RoomArea") = RFFMax
+                    newrows("Capacity") = Capacity
+                    newrows("RoomArea") = RoomArea
                     newrows("Bookable") = Bookable
 
 
@@ -598,23 +598,23 @@ Public Class Form1
                     'Populate the Room Types List Array
                     Dim loopCtr As Integer
 
-                    ' A linear search keeps BuildingListTotal free of duplicates, in order of
-                    ' first appearance. BuildingFound is reset after each row.
-                    For loopCtr = 0 To TotalBuildingCt
-                        If BuildingListTotal(loopCtr) = RoomType Then
-                            BuildingFound = 1
+                    ' A linear search keeps RoomTypeList free of duplicates, in order of
+                    ' first appearance. RoomTypeFound is reset after each row.
+                    For loopCtr = 0 To RoomTypeCount
+                        If RoomTypeList(loopCtr) = RoomType Then
+                            RoomTypeFound = 1
                         End If
                     Next
 
-                    If BuildingFound = 0 Then
+                    If RoomTypeFound = 0 Then
                         'Insert New Record
-                        TotalBuildingCt = TotalBuildingCt + 1
-                        ReDim Preserve BuildingListTotal(TotalBuildingCt)
-                        BuildingListTotal(TotalBuildingCt) = RoomType
+                        RoomTypeCount = RoomTypeCount + 1
+                        ReDim Preserve RoomTypeList(RoomTypeCount)
+                        RoomTypeList(RoomTypeCount) = RoomType
                     Else
-                        'Is already present in BuildingList    
+                        'Is already present in RoomTypeList    
                     End If
-                    BuildingFound = 0
+                    RoomTypeFound = 0
 
                 Catch ex As Microsoft.VisualBasic.FileIO.MalformedLineException
                 End Try
@@ -732,7 +732,7 @@ Public Class Form1
                         Dim Finish As String
                         Dim Week As String
                         Dim DoubleBooking As String
-                        Dim DoubleBookingFlag As Boolean
+                        Dim SizeNotNumeric As Boolean
 
                         EventKey = "KEY_" & DATASETNAME & "_" & i3 & "_" & docs(0).ToString
 
@@ -740,8 +740,8 @@ Public Class Form1
                         EventType = docs(2).ToString
                         EventOwner = docs(3).ToString
                         ' A blank or non-numeric size is stored as 1.
-                        DoubleBookingFlag = Not IsNumeric(docs(4).ToString)
-                        If DoubleBookingFlag = True Then
+                        SizeNotNumeric = Not IsNumeric(docs(4).ToString)
+                        If SizeNotNumeric = True Then
                             EventSize = 1
                         Else
                             EventSize = docs(4).ToString
@@ -774,7 +774,7 @@ Public Class Form1
 
                         Dim TimeResult As DateTime
                         Dim TimeString As String
-                        Dim IsThirty As Integer
+                        Dim StartMinutes As Integer
                         Dim LeftOver As Integer
                         Dim CorrectMinutes As Integer
 
@@ -785,19 +785,19 @@ Public Class Form1
 
                         ' FormatDateTime with ShortTime gives a two-digit 24-hour "HH:mm" string,
                         ' so characters 4 and 5 are the minutes.
-                        IsThirty = Mid(TimeString, 4, 2)
+                        StartMinutes = Mid(TimeString, 4, 2)
 
                         ' Start is rounded down to the half hour: 09:10 becomes 09:00, and 09:45
                         ' becomes 09:30 (60 - 45 = 15, 30 - 15 = 15 minutes removed).
-                        If IsThirty = 0 Or IsThirty = 30 Then
+                        If StartMinutes = 0 Or StartMinutes = 30 Then
                             'Correct Rounding Already
                         Else
-                            If IsThirty < 31 Then
+                            If StartMinutes < 31 Then
                                 'If less that 30 minutes then Round Down
-                                TimeResult = DateAdd(DateInterval.Minute, -IsThirty, TimeResult)
+                                TimeResult = DateAdd(DateInterval.Minute, -StartMinutes, TimeResult)
                             Else
                                 'If more than 30 minutes then round down
-                                LeftOver = 60 - IsThirty
+                                LeftOver = 60 - StartMinutes
                                 CorrectMinutes = 30 - LeftOver
                                 TimeResult = DateAdd(DateInterval.Minute, -CorrectMinutes, TimeResult)
                             End If
@@ -816,27 +816,27 @@ Public Class Form1
 
                         Dim TimeResult2 As DateTime
                         Dim TimeString2 As String
-                        Dim IsThirty2 As Integer
+                        Dim FinishMinutes As Integer
                         Dim LeftOver1 As Integer
 
                         TimeResult2 = Format(CDate(Finish), "HH:mm")
                         TimeString2 = FormatDateTime(TimeResult2, DateFormat.ShortTime)
 
-                        IsThirty2 = Mid(TimeString2, 4, 2)
+                        FinishMinutes = Mid(TimeString2, 4, 2)
 
                         ' Finish is rounded up to the half hour: 10:10 becomes 10:30 (20 added)
                         ' and 10:40 becomes 11:00. Only the time part is formatted, so a finish
                         ' from 23:31 to 23:59 wraps to 00:00.
-                        If IsThirty2 = 0 Or IsThirty2 = 30 Then
+                        If FinishMinutes = 0 Or FinishMinutes = 30 Then
                             'Correct Rounding Already
                         Else
-                            If IsThirty2 < 31 Then
+                            If FinishMinutes < 31 Then
                                 'If less that 30 minutes then Round Up
-                                LeftOver1 = 30 - IsThirty2
+                                LeftOver1 = 30 - FinishMinutes
                                 TimeResult2 = DateAdd(DateInterval.Minute, LeftOver1, TimeResult2)
                             Else
                                 'If more than 30 minutes then Round Up
-                                LeftOver1 = 60 - IsThirty2
+                                LeftOver1 = 60 - FinishMinutes
                                 TimeResult2 = DateAdd(DateInterval.Minute, LeftOver1, TimeResult2)
                             End If
                         End If
@@ -896,22 +896,22 @@ NextRow:
         Dim NewArr As Object
         NewArr = New Object(12, RowAdv) {}
         For Each DocumentRow2 As DataRowView In dv
-            Dim RoomsRow2 As DataRow
-            RoomsRow2 = DocumentRow2.Row
+            Dim EventsRow As DataRow
+            EventsRow = DocumentRow2.Row
 
             ' Items 1 to 11 are EventKey through DoubleBooking, so index 10 holds the slot key and
             ' index 11 is the keep flag.
-            NewArr(0, RowAdv) = RoomsRow2.Item(1).ToString
-            NewArr(1, RowAdv) = RoomsRow2.Item(2).ToString
-            NewArr(2, RowAdv) = RoomsRow2.Item(3).ToString
-            NewArr(3, RowAdv) = RoomsRow2.Item(4).ToString
-            NewArr(4, RowAdv) = RoomsRow2.Item(5).ToString
-            NewArr(5, RowAdv) = RoomsRow2.Item(6).ToString
-            NewArr(6, RowAdv) = RoomsRow2.Item(7).ToString
-            NewArr(7, RowAdv) = RoomsRow2.Item(8).ToString
-            NewArr(8, RowAdv) = RoomsRow2.Item(9).ToString
-            NewArr(9, RowAdv) = RoomsRow2.Item(10).ToString
-            NewArr(10, RowAdv) = RoomsRow2.Item(11).ToString
+            NewArr(0, RowAdv) = EventsRow.Item(1).ToString
+            NewArr(1, RowAdv) = EventsRow.Item(2).ToString
+            NewArr(2, RowAdv) = EventsRow.Item(3).ToString
+            NewArr(3, RowAdv) = EventsRow.Item(4).ToString
+            NewArr(4, RowAdv) = EventsRow.Item(5).ToString
+            NewArr(5, RowAdv) = EventsRow.Item(6).ToString
+            NewArr(6, RowAdv) = EventsRow.Item(7).ToString
+            NewArr(7, RowAdv) = EventsRow.Item(8).ToString
+            NewArr(8, RowAdv) = EventsRow.Item(9).ToString
+            NewArr(9, RowAdv) = EventsRow.Item(10).ToString
+            NewArr(10, RowAdv) = EventsRow.Item(11).ToString
             ' Every row starts as kept; the pass below clears the flag on repeats.
             NewArr(11, RowAdv) = "1"
 
@@ -957,7 +957,7 @@ NextRow:
         ' Output files are named "<dataset> RUIS ....txt" in the output folder. FileMode.Create
         ' overwrites an existing file, and FileShare.None makes the open fail if another program
         ' holds it.
-        FullPath = FileName & "\" & DATASETNAME & " RUIS Org Structure.txt"
+        FullPath = FolderName & "\" & DATASETNAME & " RUIS Org Structure.txt"
 
         ExportFile = New FileStream(FullPath, FileMode.Create, FileAccess.Write, FileShare.None)
         ExportWriter = New StreamWriter(ExportFile)
@@ -969,17 +969,17 @@ NextRow:
 
         For Each DocumentRow As DataRowView In dv
             'Loop through each record
-            Dim RoomsRow As DataRow
-            RoomsRow = DocumentRow.Row
+            Dim DeptsRow As DataRow
+            DeptsRow = DocumentRow.Row
 
             ' The departments header line was stored as a data row with the "F_" prefix added, so
             ' it is recognised by that value and left out of the file.
-            If RoomsRow.Item(1).ToString = "F_FacultyKey" Then
+            If DeptsRow.Item(1).ToString = "F_FacultyKey" Then
                 'Do Not Print Out
             Else
 
-                fileentry = RoomsRow.Item(1).ToString & vbTab & RoomsRow.Item(2).ToString & vbTab & RoomsRow.Item(3).ToString & vbTab & _
-                    RoomsRow.Item(4).ToString & vbTab & RoomsRow.Item(5).ToString & vbTab & RoomsRow.Item(6).ToString
+                fileentry = DeptsRow.Item(1).ToString & vbTab & DeptsRow.Item(2).ToString & vbTab & DeptsRow.Item(3).ToString & vbTab & _
+                    DeptsRow.Item(4).ToString & vbTab & DeptsRow.Item(5).ToString & vbTab & DeptsRow.Item(6).ToString
                 ExportWriter.WriteLine(fileentry.ToString)
 
             End If
@@ -991,7 +991,7 @@ NextRow:
             ExportWriter.Close()
         End If
 
-        FullPath = FileName & "\" & DATASETNAME & " RUIS Rooms.txt"
+        FullPath = FolderName & "\" & DATASETNAME & " RUIS Rooms.txt"
 
         ExportFile = New FileStream(FullPath, FileMode.Create, FileAccess.Write, FileShare.None)
         ExportWriter = New StreamWriter(ExportFile)
@@ -1035,7 +1035,7 @@ NextRow:
 
         'Now The Targets List Output
 
-        FullPath = FileName & "\" & DATASETNAME & " RUIS Targets.txt"
+        FullPath = FolderName & "\" & DATASETNAME & " RUIS Targets.txt"
 
         ExportFile = New FileStream(FullPath, FileMode.Create, FileAccess.Write, FileShare.None)
         ExportWriter = New StreamWriter(ExportFile)
@@ -1049,10 +1049,10 @@ NextRow:
         ' Index 0 holds the "Room Type List" placeholder. Index 1 holds the room type column label
         ' from the rooms header row, which is always the first entry added. Real room types
         ' therefore start at 2.
-        For X = 2 To TotalBuildingCt
+        For X = 2 To RoomTypeCount
 
             ' Every room type gets the same fixed targets and today's date as dd/MM/yyyy.
-            entry = DATASETNAME & " Targets" & vbTab & BuildingListTotal(X) & vbTab & "70" & vbTab & "80" & vbTab & _
+            entry = DATASETNAME & " Targets" & vbTab & RoomTypeList(X) & vbTab & "70" & vbTab & "80" & vbTab & _
                "2.0" & vbTab & "40" & vbTab & "100" & vbTab & "Created on: " & _
                Format(Date.Now, "dd/MM/yyyy")
 
@@ -1068,7 +1068,7 @@ NextRow:
 
         EntryFlag = "1"
 
-        FullPath = FileName & "\" & DATASETNAME & " RUIS Events.txt"
+        FullPath = FolderName & "\" & DATASETNAME & " RUIS Events.txt"
 
         ExportFile = New FileStream(FullPath, FileMode.Create, FileAccess.Write, FileShare.None)
         ExportWriter = New StreamWriter(ExportFile)
