@@ -41,7 +41,7 @@ Public Class Form1
         ' then exits without touching the text boxes.
         OpenFileDialog1.ShowDialog()
 
-        strName = OpenFileDialog1.FileName.ToString
+        strName = OpenFileDialog1.FileName
         strName_Length = Len(strName)
 
         If strName_Length = 0 Then
@@ -89,7 +89,7 @@ Public Class Form1
         OpenFileDialog1.Filter = "Text Files(*.txt)|*.txt|All Files (*.*)|*.*"
         OpenFileDialog1.ShowDialog()
 
-        strName = OpenFileDialog1.FileName.ToString
+        strName = OpenFileDialog1.FileName
         strName_Length = Len(strName)
 
         If strName_Length = 0 Then
@@ -136,7 +136,7 @@ Public Class Form1
         OpenFileDialog1.Filter = "Text Files(*.txt)|*.txt|All Files (*.*)|*.*"
         OpenFileDialog1.ShowDialog()
 
-        strName = OpenFileDialog1.FileName.ToString
+        strName = OpenFileDialog1.FileName
         strName_Length = Len(strName)
 
         If strName_Length = 0 Then
@@ -164,13 +164,11 @@ Public Class Form1
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
 
         Dim folderDialog1 As New FolderBrowserDialog
-        Dim StartingPath As String
 
         folderDialog1.Description = "Please Select A Folder For The RUIS Files Output"
 
         Try
-            StartingPath = TextBox4.Text.ToString
-            folderDialog1.SelectedPath = StartingPath
+            folderDialog1.SelectedPath = TextBox4.Text
         Catch
             folderDialog1.RootFolder = System.Environment.SpecialFolder.Desktop
         End Try
@@ -237,7 +235,7 @@ Public Class Form1
                   Mid$(DATASETNAME, k, 1) = ":" Or Mid$(DATASETNAME, k, 1) = "*" Or _
                   Mid$(DATASETNAME, k, 1) = "?" Or Mid$(DATASETNAME, k, 1) = "<" Or _
                   Mid$(DATASETNAME, k, 1) = ">" Or Mid$(DATASETNAME, k, 1) = "|" Or _
-                  Mid$(DATASETNAME, k, 1) = Chr(34) Then
+                  Mid$(DATASETNAME, k, 1) = ControlChars.Quote Then
                 MsgBox("The character " & Mid$(DATASETNAME, k, 1) & _
                       " is not allowed." & vbLf & vbLf & _
                       "Please enter another Dataset name.", MsgBoxStyle.Critical, "CMIS RUIS Interface")
@@ -317,7 +315,7 @@ Public Class Form1
 
         Using MyReader As New Microsoft.VisualBasic.FileIO.TextFieldParser(strName)
             MyReader.TextFieldType = FieldType.Delimited
-            MyReader.SetDelimiters(Chr(9))
+            MyReader.SetDelimiters(vbTab)
 
             While Not MyReader.EndOfData
                 Try
@@ -465,7 +463,7 @@ Public Class Form1
         'Process Rooms Data
         Using MyReader As New Microsoft.VisualBasic.FileIO.TextFieldParser(filename2)
             MyReader.TextFieldType = FieldType.Delimited
-            MyReader.SetDelimiters(Chr(9))
+            MyReader.SetDelimiters(vbTab)
 
             While Not MyReader.EndOfData
                 Try
@@ -694,7 +692,7 @@ Public Class Form1
         'Process Events Data
         Using MyReader As New Microsoft.VisualBasic.FileIO.TextFieldParser(filename3)
             MyReader.TextFieldType = FieldType.Delimited
-            MyReader.SetDelimiters(Chr(9))
+            MyReader.SetDelimiters(vbTab)
 
             While Not MyReader.EndOfData
                 Try
@@ -802,7 +800,7 @@ Public Class Form1
                                 TimeResult = DateAdd(DateInterval.Minute, -CorrectMinutes, TimeResult)
                             End If
                         End If
-                        Start = Format(TimeResult, "HH:mm").ToString
+                        Start = Format(TimeResult, "HH:mm")
 
                         Finish = docs(8).ToString
                         ' CDate cannot parse an hour of 24, so an end-of-day midnight is replaced
@@ -841,7 +839,7 @@ Public Class Form1
                             End If
                         End If
 
-                        Finish = Format(TimeResult2, "HH:mm").ToString
+                        Finish = Format(TimeResult2, "HH:mm")
 
                         Week = docs(9).ToString
                         If Week = "" Then
@@ -963,7 +961,7 @@ NextRow:
         ExportWriter = New StreamWriter(ExportFile)
         CSVHDR6 = "FacultyKey" & vbTab & "FacultyName" & vbTab & "SchoolKey" & vbTab & "SchoolName" & vbTab & _
                         "DeptKey" & vbTab & "DeptName"
-        ExportWriter.WriteLine(CSVHDR6.ToString)
+        ExportWriter.WriteLine(CSVHDR6)
 
         dv = dt.DefaultView()
 
@@ -980,7 +978,7 @@ NextRow:
 
                 fileentry = DeptsRow.Item(1).ToString & vbTab & DeptsRow.Item(2).ToString & vbTab & DeptsRow.Item(3).ToString & vbTab & _
                     DeptsRow.Item(4).ToString & vbTab & DeptsRow.Item(5).ToString & vbTab & DeptsRow.Item(6).ToString
-                ExportWriter.WriteLine(fileentry.ToString)
+                ExportWriter.WriteLine(fileentry)
 
             End If
         Next
@@ -1000,7 +998,7 @@ NextRow:
 
         CSVHDR3 = "RoomKey" & vbTab & "Name" & vbTab & "RoomController" & vbTab & "Campus" & vbTab & "Precinct" & vbTab & _
         "Building" & vbTab & "RoomType" & vbTab & "BenchmarkType" & vbTab & "Capacity" & vbTab & "RoomArea" & vbTab & "Bookable" & vbTab & "NTUsage"
-        ExportWriter.WriteLine(CSVHDR3.ToString)
+        ExportWriter.WriteLine(CSVHDR3)
 
 
         dv = dtRooms.DefaultView()
@@ -1021,7 +1019,7 @@ NextRow:
                 RoomsRow.Item(4).ToString & vbTab & RoomsRow.Item(5).ToString & vbTab & RoomsRow.Item(6).ToString & vbTab & _
                 RoomsRow.Item(7).ToString & vbTab & RoomsRow.Item(8).ToString & vbTab & RoomsRow.Item(9).ToString & vbTab & _
                 RoomsRow.Item(10).ToString & vbTab & RoomsRow.Item(11).ToString
-                ExportWriter.WriteLine(fileentry.ToString)
+                ExportWriter.WriteLine(fileentry)
 
             End If
         Next
@@ -1044,7 +1042,7 @@ NextRow:
 
         CSVHDR3 = "Name" & vbTab & "Room Type" & vbTab & "RFF" & vbTab & "SOF" & vbTab & "SqMPerSeat" & vbTab & _
         "MaxHrsPW" & vbTab & "MaxLoadPerEvent" & vbTab & "Comment"
-        ExportWriter.WriteLine(CSVHDR3.ToString)
+        ExportWriter.WriteLine(CSVHDR3)
 
         ' Index 0 holds the "Room Type List" placeholder. Index 1 holds the room type column label
         ' from the rooms header row, which is always the first entry added. Real room types
@@ -1056,7 +1054,7 @@ NextRow:
                "2.0" & vbTab & "40" & vbTab & "100" & vbTab & "Created on: " & _
                Format(Date.Now, "dd/MM/yyyy")
 
-            ExportWriter.WriteLine(entry.ToString)
+            ExportWriter.WriteLine(entry)
 
         Next
 
@@ -1075,7 +1073,7 @@ NextRow:
         CSVHDR2 = "EventKey" & vbTab & "EventID" & vbTab & "EventType" & vbTab & "EventOwner" & vbTab & "EventSize" & vbTab & _
         "RoomKey" & vbTab & "Day" & vbTab & "Start" & vbTab & "Finish" & vbTab & "Week"
 
-        ExportWriter.WriteLine(CSVHDR2.ToString)
+        ExportWriter.WriteLine(CSVHDR2)
 
         ' Runs to RowAdv inclusive. The trailing empty slot has no flag, so it is never written.
         For X = 0 To RowAdv
@@ -1084,7 +1082,7 @@ NextRow:
                 fileentry = NewArr(0, X) & vbTab & NewArr(1, X) & vbTab & NewArr(2, X) & vbTab & NewArr(3, X) & vbTab & _
                 NewArr(4, X) & vbTab & NewArr(5, X) & vbTab & NewArr(6, X) & vbTab & NewArr(7, X) & vbTab & NewArr(8, X) & vbTab & _
                 NewArr(9, X)
-                ExportWriter.WriteLine(fileentry.ToString)
+                ExportWriter.WriteLine(fileentry)
             Else
                 'This statement does NOT need to be written as a record as it is an event that overlaps from a preceding timeslot
             End If
